@@ -179,6 +179,8 @@ Public Class frmMain
             intTimeOut = 2000
             MyBTLF.WriteTimeOut = intTimeOut
             Ini.Settings.SetValue("WriteTimeOut", MyBTLF.WriteTimeOut)
+        Else
+            MyBTLF.WriteTimeOut = intTimeOut
         End If
         RFID.MifareKey = Ini.Settings.GetString("MifareKey")
         If RFID.MifareKey = "" Then

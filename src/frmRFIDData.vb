@@ -31,7 +31,7 @@ Public Class frmRFIDData
         ' The connection is closed and reopened so each action starts on a fresh connection.
         fc.CloseConnection()
         fc.OpenConnection()
-        If fc.conn_bar.State = ConnectionState.Open Then
+        If fc.conn_bar IsNot Nothing AndAlso fc.conn_bar.State = ConnectionState.Open Then
             fc.SC(1)
             'Data Grid leeren
             frmDataDlg.DataGrid1.DataSource = Nothing
@@ -77,7 +77,7 @@ Public Class frmRFIDData
 
         fc.CloseConnection()
         fc.OpenConnection()
-        If fc.conn_bar.State = ConnectionState.Open Then
+        If fc.conn_bar IsNot Nothing AndAlso fc.conn_bar.State = ConnectionState.Open Then
 
             ' Single quotes are doubled because the tag ID is pasted into both the SQL text and
             ' the DataTable.Select filter.
@@ -320,7 +320,7 @@ Public Class frmRFIDData
         fc.OpenConnection()
         ' If the connection cannot be opened, the function returns False without touching the
         ' table.
-        If fc.conn_bar.State <> ConnectionState.Open Then
+        If fc.conn_bar Is Nothing OrElse fc.conn_bar.State <> ConnectionState.Open Then
             fc.CloseConnection()
             Exit Function
         End If
