@@ -46,6 +46,20 @@ Public Module Program
         Expect(Function() Shown(Of T)() IsNot Nothing, Sub() Act(Shown(Of T)()))
     End Sub
 
+    ''' <summary>Opens the dialog that Opener (a button or menu item) shows, runs Act on it, then closes it.</summary>
+    Public Sub Dialog(Of T As Form)(ByVal Opener As Object, ByVal Act As Action(Of T))
+        WhenShown(Of T)(Sub(f)
+                            Act(f)
+                            f.Close()
+                        End Sub)
+        Opener.PerformClick()
+    End Sub
+
+    ''' <summary>The lines of a dialog's log.</summary>
+    Public Function Log(ByVal List As ListBox) As String
+        Return String.Join("|", List.Items.Cast(Of Object))
+    End Function
+
     Private Function MessageBoxShown() As Form
         ' Mono keeps a message box out of Application.OpenForms; its window table holds it.
         Dim windows As Hashtable = GetType(Form).Assembly.GetType("System.Windows.Forms.Hwnd") _

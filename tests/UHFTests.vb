@@ -1,0 +1,23 @@
+Public Class UHFTests
+    <Fact>
+    Public Sub ReadTransponderAndBlockWriteThenReadOn24DigitUID()
+        Reset()
+        SetReader("UHF", "ID ISC.LRU1000 UHF", True, "EPC 300833B2DDD9014000000001 - ")
+        Run(Sub()
+                Assert.Equal("UHF Reader Config.", fc.btReaderLF.Text)
+                Dialog(Of frmUHF)(fc.btReaderLF, Sub(f)
+                                                     f.btReadTransponder.PerformClick()
+                                                     Assert.Equal("300833B2DDD9014000000001|EPC Class 1 Gen 2", Log(f.ListBox1))
+                                                     f.cbReadWriteBox.SelectedIndex = 1
+                                                     f.NumBlock.Value = 2
+                                                     f.txtData.Text = "ABCDEFGH"
+                                                     f.btReadWriteData.PerformClick()
+                                                     Assert.EndsWith("Write = OK", Log(f.ListBox1))
+                                                     f.cbReadWriteBox.SelectedIndex = 0
+                                                     f.txtData.Text = ""
+                                                     f.btReadWriteData.PerformClick()
+                                                     Assert.Equal("ABCDEFGH", f.txtData.Text)
+                                                 End Sub)
+            End Sub)
+    End Sub
+End Class
