@@ -114,16 +114,19 @@ Public Module Program
     End Sub
 
     ''' <summary>
-    ''' Starts the program as its Sub Main does, runs Body once the reader probe has ended, then
-    ''' exits through the Exit menu (confirmed). Throws what failed inside.
+    ''' Starts the program as its Sub Main does, runs Body once the reader probe has ended and,
+    ''' after the steps that Body expects, exits through the Exit menu (confirmed). Throws what
+    ''' failed inside.
     ''' </summary>
     Public Sub Run(ByVal Body As Action)
         Messages.Clear() : Steps.Clear() : Failure = Nothing : Started = Now
         Expect(Function() fc IsNot Nothing AndAlso fc.Visible AndAlso Not fc.InitTimer.Enabled _
                  AndAlso fc.lbReaderInfo.Text <> "Search Reader...", Sub()
                                                                      Body()
-                                                                     Reply(DialogResult.Yes)
-                                                                     fc.ExitItem.PerformClick()
+                                                                     Expect(Function() Steps.Count = 1, Sub()
+                                                                                                            Reply(DialogResult.Yes)
+                                                                                                            fc.ExitItem.PerformClick()
+                                                                                                        End Sub)
                                                                  End Sub)
         StartTimer()
         Try
