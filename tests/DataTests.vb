@@ -84,4 +84,20 @@ Public Class DataTests
                     Assert.Equal(TagID, f.txtBox1.Text)
                 End Sub)
     End Sub
+
+    <Fact>
+    Public Sub MifareTagKeepsField2PaddedInBlock2()
+        Reset()
+        File.WriteAllText(Path.Combine(Bin, "RFIDDemo.ini"), "HF_Reader_Typ=1" & vbLf & "MifareKey=A0A1A2A3A4A5")
+        SetReader("HF", "ID ISC.MR101 HF", True, "Mifare 00000000A1B2C3D4 A0A1A2A3A4A5 ")
+        Run(Sub() Dialog(Of frmRFIDData)(fc.btData, Sub(f)
+                                                        Assert.Equal("ISO 14443 (Mifare) - RW", f.lbInfo1.Text)
+                                                        f.btReadTag.PerformClick()
+                                                        Assert.Equal("00000000A1B2C3D4", f.txtBox1.Text)
+                                                        f.txtBox2.Text = "Lot 7"
+                                                        f.btWrite.PerformClick()
+                                                        Assert.StartsWith("1|00000000A1B2C3D4,Lot 7,", Data(f))
+                                                    End Sub))
+        Assert.Contains("A0A1A2A3A4A5 " & New String("0"c, 64) & "4C6F7420372020202020202020202020", File.ReadAllText(Path.Combine(Bin, "Reader.txt")))
+    End Sub
 End Class

@@ -64,11 +64,12 @@ Public Class HFTests
                         f.cbReadWriteBox.SelectedIndex = 1
                         f.NumBlock.Value = 4
                         f.txtData.Text = "0123456789ABCDEF"
+                        SetKey(f, "FFFFFFFFFFFF")
                         f.btReadWriteData.PerformClick()
                         Assert.EndsWith("Mifare authentication error|Write = ERROR", Log(f.ListBox1))
                         SetKey(f, "A0A1A2")
                         Assert.Equal("Error. Text need 12 digits Hex", Messages(0))
-                        Assert.Equal("000000000000", fc.RFID.MifareKey)
+                        Assert.Equal("FFFFFFFFFFFF", fc.RFID.MifareKey)
                         SetKey(f, "A0A1A2A3A4A5")
                         f.btReadWriteData.PerformClick()
                         Assert.EndsWith("Write = OK", Log(f.ListBox1))

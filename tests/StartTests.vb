@@ -17,6 +17,14 @@ Public Class StartTests
         Assert.Contains("LFComport=1", ini)
         Assert.Contains("GarvetroDB=" & Bin & "\TIDGarvetro.sdf", ini)
     End Sub
+
+    <Fact>
+    Public Sub StartWithoutDatabaseSaysNotFound()
+        Reset()
+        File.Delete(Path.Combine(Bin, "TIDGarvetro.sdf"))
+        SetReader("none", "", True)
+        Run(Sub() Assert.Equal("Database not found", fc.lbDBInfo.Text))
+    End Sub
 End Class
 
 Public Class SettingsTests
@@ -30,7 +38,8 @@ Public Class SettingsTests
                 fc.SoundItem.PerformClick()
             End Sub)
         Dim ini As String = File.ReadAllText(Path.Combine(Bin, "RFIDDemo.ini"))
-        For Each setting As String In {"Reader_Typ=2", "HF_Reader_Typ=0", "WriteTimeOut=5000", "ReadTimeOut=2000", "MifareKey=A0A1A2A3A4A5", "Sound=True", "TagType=0"}
+        For Each setting As String In {"Reader_Typ=2", "HF_Reader_Typ=0", "GarvetroDB=", "LFComport=1", "TagName=1 - HITAG S", "TagType=0",
+                                        "TitanPassword=00000000", "Hitag2Password=4D494B52", "MifareKey=A0A1A2A3A4A5", "Sound=True", "WriteTimeOut=5000"}
             Assert.Contains(setting, ini)
         Next
         Run(Sub()
