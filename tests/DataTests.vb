@@ -31,7 +31,7 @@ Public Class DataTests
     End Function
 
     <Fact>
-    Public Sub ReadNewTagShowsTodayAndWriteInsertsRow()
+    Public Sub ReadNewTagShowsTodayWriteInsertsRowAndExitCloses()
         RunData(Sub(f)
                     Assert.Equal("0", Data(f))
                     f.btReadTag.PerformClick()
@@ -44,6 +44,10 @@ Public Class DataTests
                     Assert.Matches("^1\|" & TagID & ",NEW,Field 3,,\d", Data(f))
                     f.btReadTag.PerformClick()
                     Assert.Equal("NEW     ", f.txtBox2.Text)
+                    Reply(DialogResult.Yes)
+                    f.ExitItem.PerformClick()
+                    Assert.False(f.Visible)
+                    Assert.Null(fc.conn_bar)
                 End Sub)
     End Sub
 

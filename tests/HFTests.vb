@@ -30,6 +30,19 @@ Public Class HFTests
     End Sub
 
     <Fact>
+    Public Sub VersionShowsReaderInfoThenClearAndClose()
+        RunHF(True, Sub(f)
+                        f.btGetVersion.PerformClick()
+                        Assert.Equal("Port: 1|Reader: HF|ID ISC.MR101 HF|Transponders in field: 1", Log(f.ListBox1))
+                        f.ClearItem.PerformClick()
+                        Assert.Equal("", Log(f.ListBox1))
+                        Reply(DialogResult.Yes)
+                        f.ExitItem.PerformClick()
+                        Assert.False(f.Visible)
+                    End Sub, Iso)
+    End Sub
+
+    <Fact>
     Public Sub ReadTransponderWithoutPowerReinitsReader()
         RunHF(False, Sub(f)
                          SetReader("HF", "ID ISC.MR101 HF", True, Iso)

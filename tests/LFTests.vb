@@ -47,10 +47,16 @@ Public Class LFTests
     End Sub
 
     <Fact>
-    Public Sub VersionIsLogged()
+    Public Sub VersionIsLoggedThenClearAndClose()
         RunLF("BT-LF btrw-rw V2", Sub(f)
+                                      Assert.Equal("Port ON", fc.lbPower.Text)
                                       f.btGetVersion.PerformClick()
                                       Assert.Equal("BT-LF btrw-rw V2", Log(f.ListBox1))
+                                      f.ClearItem.PerformClick()
+                                      Assert.Equal("", Log(f.ListBox1))
+                                      Reply(DialogResult.Yes)
+                                      f.ExitItem.PerformClick()
+                                      Assert.False(f.Visible)
                                   End Sub)
     End Sub
 

@@ -20,4 +20,19 @@ Public Class UHFTests
                                                  End Sub)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub VersionShowsReaderInfoThenClearAndClose()
+        Reset()
+        SetReader("UHF", "ID ISC.LRU1000 UHF", True)
+        Run(Sub() Dialog(Of frmUHF)(fc.btReaderLF, Sub(f)
+                                                       f.btGetVersion.PerformClick()
+                                                       Assert.Equal("Port: 1|Reader: UHF|ID ISC.LRU1000 UHF|Transponders in field: 0", Log(f.ListBox1))
+                                                       f.MenuItem1.PerformClick()
+                                                       Assert.Equal("", Log(f.ListBox1))
+                                                       Reply(DialogResult.Yes)
+                                                       f.ExitItem.PerformClick()
+                                                       Assert.False(f.Visible)
+                                                   End Sub))
+    End Sub
 End Class
