@@ -1,7 +1,6 @@
 ' Replacement for SQL Server Compact's System.Data.SqlServerCe, whose engine is a Windows library.
 ' It hands the work to SQLite through Mono.Data.Sqlite. Its engine has no password: of the
 ' connection string it takes the data source alone, turned into this system's path.
-Imports System.ComponentModel
 Imports System.IO
 
 Public Class SqlCeConnection
