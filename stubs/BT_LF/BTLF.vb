@@ -91,7 +91,7 @@ Public Class BTLF
         ElseIf Block < 0 Or Block > 63 Then
             reply = "- 2"
         Else
-            reply = BitConverter.ToString(Selected.Read(Block, 1, BlockSize(Type))).Replace("-", "")
+            reply = ReaderState.BytesToHex(Selected.Read(Block, 1, BlockSize(Type)))
         End If
         Return Send("R" & Type & " " & Block, reply)
     End Function
@@ -129,10 +129,10 @@ Public Class BTLF
     End Function
 
     Public Function HexToASCII(ByVal Hex As String) As String
-        Return System.Text.Encoding.GetEncoding(28591).GetString(ReaderState.HexToBytes(Hex))
+        Return ReaderState.Latin1.GetString(ReaderState.HexToBytes(Hex))
     End Function
 
     Public Function ASCIIToHex(ByVal Text As String) As String
-        Return BitConverter.ToString(System.Text.Encoding.GetEncoding(28591).GetBytes(Text)).Replace("-", "")
+        Return ReaderState.BytesToHex(ReaderState.Latin1.GetBytes(Text))
     End Function
 End Class

@@ -124,14 +124,14 @@ Namespace FeigReader
 
         ''' <summary>Reads Count units of UnitSize bytes as text into BlockDataAScII.</summary>
         Private Function ReadUnits(ByVal Block As Integer, ByVal Count As Integer, ByVal UnitSize As Integer) As Boolean
-            mBlockData = System.Text.Encoding.GetEncoding(28591).GetString(Selected.Read(Block, Count, UnitSize))
+            mBlockData = ReaderState.Latin1.GetString(Selected.Read(Block, Count, UnitSize))
             mLastErrorID = 0
             Return True
         End Function
 
         Private Function WriteUnits(ByVal Block As Integer, ByVal Count As Integer, ByVal Data As String, ByVal UnitSize As Integer) As Boolean
             If Data.Length <> Count * UnitSize Then Return Fail(3, "Data length error")
-            Selected.Write(Block, UnitSize, System.Text.Encoding.GetEncoding(28591).GetBytes(Data))
+            Selected.Write(Block, UnitSize, ReaderState.Latin1.GetBytes(Data))
             mLastErrorID = 0
             Return True
         End Function

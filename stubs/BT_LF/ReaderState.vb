@@ -65,7 +65,7 @@ Friend Module ReaderState
         lines.Add("version=" & Version)
         lines.Add("power=" & If(Power, "1", "0"))
         For Each t As Transponder In Tags
-            lines.Add("tag=" & t.Type & " " & t.ID & " " & t.Secret & " " & BitConverter.ToString(t.Memory.ToArray).Replace("-", ""))
+            lines.Add("tag=" & t.Type & " " & t.ID & " " & t.Secret & " " & BytesToHex(t.Memory.ToArray))
         Next
         File.WriteAllLines(FileName, lines.ToArray)
     End Sub
@@ -84,6 +84,13 @@ Friend Module ReaderState
             If Uri.IsHexDigit(c) = False Then Return False
         Next
         Return True
+    End Function
+
+    ''' <summary>Tag data as text, one character a byte.</summary>
+    Public ReadOnly Latin1 As System.Text.Encoding = System.Text.Encoding.GetEncoding(28591)
+
+    Public Function BytesToHex(ByVal Data() As Byte) As String
+        Return BitConverter.ToString(Data).Replace("-", "")
     End Function
 
     Public Function HexToBytes(ByVal Hex As String) As Byte()
