@@ -34,6 +34,18 @@ Public Class LFTests
     End Sub
 
     <Fact>
+    Public Sub ContinuousReadRunsUntilUnchecked()
+        RunLF("BT-LF btrw-rw V2", Sub(f)
+                                      f.TagView.SelectedIndex = 0
+                                      f.cbConti.Checked = True
+                                      Expect(Function() f.ListBox1.Items.Count >= 3, Sub() f.cbConti.Checked = False)
+                                      f.btReadTransponder.PerformClick()
+                                      Assert.StartsWith("Start Continues Read|TAG-Nr. :04A1B2C3D4|TAG-Nr. :04A1B2C3D4", Log(f.ListBox1))
+                                      Assert.True(f.btReadTransponder.Enabled)
+                                  End Sub, Tag1)
+    End Sub
+
+    <Fact>
     Public Sub ReadTransponderWithoutPowerReportsPowerDown()
         Reset()
         SetReader("LF", "BT-LF btrw-ti V3", False, Tag1)
@@ -84,23 +96,37 @@ Public Class LFTests
         RunLF("BT-LF btrw-ti V3", Sub(f)
                                       f.TagView.SelectedIndex = 2
                                       Assert.True(f.TitanPassItem.Enabled)
-                                      ChangePassword(f, "12345678")
+                                      ChangePassword(f.TitanPassItem, "12345678")
                                       Assert.Equal("No Transponder selected", Messages(1))
                                       f.btReadTransponder.PerformClick()
-                                      ChangePassword(f, "12345678")
+                                      ChangePassword(f.TitanPassItem, "12345678")
                                       Assert.Equal("OK", Messages(3))
                                       Assert.Equal("12345678", fc.MyBTLF.TitanPassword)
                                   End Sub, Titan)
         Assert.Contains("tag=7 00AABBCCDD 12345678", File.ReadAllText(Path.Combine(Bin, "Reader.txt")))
     End Sub
 
-    Private Sub ChangePassword(ByVal f As frmLF, ByVal NewPassword As String)
-        Dialog(Of frmPassword)(f.TitanPassItem, Sub(p)
-                                                    p.txtPassword2.Text = NewPassword
-                                                    Reply(DialogResult.Yes)
-                                                    Reply()
-                                                    p.btChange.PerformClick()
-                                                End Sub)
+    Private Sub ChangePassword(ByVal Item As MenuItem, ByVal NewPassword As String, Optional ByVal OldPassword As String = Nothing)
+        Dialog(Of frmPassword)(Item, Sub(p)
+                                         If OldPassword IsNot Nothing Then p.txtPassword1.Text = OldPassword
+                                         p.txtPassword2.Text = NewPassword
+                                         Reply(DialogResult.Yes)
+                                         Reply()
+                                         p.btChange.PerformClick()
+                                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Hitag2PasswordChangeNeedsTheTagsPassword()
+        RunLF("BT-LF btrw-rw V2", Sub(f)
+                                      f.TagView.SelectedIndex = 2
+                                      f.btReadTransponder.PerformClick()
+                                      ChangePassword(f.Hitag2Item, "22222222")
+                                      Assert.Equal("[- 5]Error", Messages(1))
+                                      ChangePassword(f.Hitag2Item, "22222222", "11111111")
+                                      Assert.Equal("OK", Messages(3))
+                                      Assert.Equal("22222222", fc.MyBTLF.Hitag2Password)
+                                  End Sub, "5 0011223344 11111111 ")
     End Sub
 
     <Fact>
