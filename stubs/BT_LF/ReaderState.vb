@@ -50,9 +50,9 @@ Friend Module ReaderState
                 Case "version" : Version = value
                 Case "power" : Power = (value = "1")
                 Case "tag"
-                    Dim f() As String = (value & " - -").Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
-                    Dim t As New Transponder With {.Type = f(0), .ID = f(1), .Secret = f(2)}
-                    If f.Length > 5 Then t.Memory.AddRange(HexToBytes(f(3)))
+                    Dim f() As String = value.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                    Dim t As New Transponder With {.Type = f(0), .ID = f(1), .Secret = If(f.Length > 2, f(2), "-")}
+                    If f.Length > 3 Then t.Memory.AddRange(HexToBytes(f(3)))
                     Tags.Add(t)
             End Select
         Next
