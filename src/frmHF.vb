@@ -7,12 +7,12 @@ Public Class frmHF
 #Region "Sub InfoAdd"
     Sub InfoAdd(ByVal Value As String)
         Try
-            ' Empty messages are dropped. At 1000 entries the whole log is cleared, including the
-            ' line just added.
+            ' Empty messages are dropped. At 1000 entries the whole log is cleared before the new
+            ' line is added.
             If Value = "" Or Len(Value) = 0 Then Exit Sub
+            If ListBox1.Items.Count >= 1000 Then ListBox1.Items.Clear()
             ListBox1.Items.Add(Value)
             ListBox1.SelectedIndex = ListBox1.Items.Count - 1
-            If ListBox1.Items.Count >= 1000 Then ListBox1.Items.Clear()
         Catch ex As Exception
         End Try
     End Sub
@@ -44,6 +44,11 @@ Public Class frmHF
             InfoAdd("Stop Continues Read")
         End If
         If MsgBox("Close Form ?", vbYesNo, Me.Text) = vbYes Then Me.Close()
+    End Sub
+
+    Private Sub frmHF_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        ' A close from the title bar ends a running continuous read too.
+        cbConti.Checked = False
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OtherItem.Click

@@ -142,7 +142,7 @@ Public Class frmLF
         Try
             ' The buttons stay disabled while reading so that clicks handled during DoEvents
             ' cannot start a second read or a block operation. The Finally block always enables
-            ' them again.
+            ' them again, the block button only for a writable tag type.
             btReadTransponder.Enabled = False
             btReadWriteData.Enabled = False
             btGetVersion.Enabled = False
@@ -158,9 +158,9 @@ Public Class frmLF
                 ' a continuous read could never be stopped from the screen.
                 Application.DoEvents()
 
-                If fc.TagType = 7 Then
-                    ' For type 7 this sets the TITAN password to "00000000" before every select,
-                    ' replacing any password entered through the TITAN menu.
+                If fc.TagType = 7 And fc.MyBTLF.TitanPassword = "" Then
+                    ' For type 7 the TITAN password falls back to "00000000" only when none is set,
+                    ' so a password entered through the TITAN menu is kept.
                     fc.MyBTLF.TitanPassword = "00000000"
                 End If
                 fc.RFIDData = fc.MyBTLF.SelectTag(fc.TagType)
@@ -185,7 +185,8 @@ Public Class frmLF
 
         Finally
             btReadTransponder.Enabled = True
-            btReadWriteData.Enabled = True
+            ' The block button follows the selected tag type, so it stays off for read-only types.
+            SetActiveButton()
             btGetVersion.Enabled = True
         End Try
     End Sub
@@ -193,13 +194,13 @@ Public Class frmLF
     Public Sub InfoAdd(ByVal Value As String)
         Try
             If Value = "" Or Len(Value) = 0 Then : Exit Sub : End If
-            ListBox1.Items.Add(Value)
-            ListBox1.SelectedIndex = ListBox1.Items.Count - 1
-            ' The log is cleared at 1000 entries to keep it bounded. The entry just added is
-            ' cleared as well.
+            ' The log is cleared at 1000 entries to keep it bounded, before the new entry is
+            ' added, so that entry stays shown.
             If ListBox1.Items.Count >= 1000 Then
                 ListBox1.Items.Clear()
             End If
+            ListBox1.Items.Add(Value)
+            ListBox1.SelectedIndex = ListBox1.Items.Count - 1
         Catch ex As Exception
         End Try
     End Sub
@@ -249,6 +250,11 @@ Public Class frmLF
         If MsgBox("Close Form ?", MsgBoxStyle.YesNo, Me.Text) = MsgBoxResult.Yes Then
             Me.Close()
         End If
+    End Sub
+
+    Private Sub frmLF_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        ' A close from the title bar ends a running continuous read too.
+        cbConti.Checked = False
     End Sub
 
     Private Sub cbReadWriteBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbReadWriteBox.SelectedIndexChanged

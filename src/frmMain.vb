@@ -698,9 +698,9 @@ Public Class frmMain
         End If
         If frmRFIDDataDlg IsNot Nothing Then
             If frmRFIDDataDlg.frmDataDlg IsNot Nothing Then
-                frmRFIDDataDlg.Close()
-                frmRFIDDataDlg.Dispose()
-                frmRFIDDataDlg = Nothing
+                frmRFIDDataDlg.frmDataDlg.Close()
+                frmRFIDDataDlg.frmDataDlg.Dispose()
+                frmRFIDDataDlg.frmDataDlg = Nothing
             End If
             frmRFIDDataDlg.Close()
             frmRFIDDataDlg.Dispose()
@@ -845,7 +845,7 @@ Public Class frmMain
             MyBTLF.PowerCheck = True
         Else
             lbPowerCheck.Text = "Powercheck = OFF"
-            MyBTLF.PowerCheck = True
+            MyBTLF.PowerCheck = False
         End If
     End Sub
 

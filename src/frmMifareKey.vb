@@ -16,11 +16,11 @@ Public Class frmMifareKey
     Private Sub btChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChange.Click
 
         ' MaxLength already stops input beyond 12 characters, so this check rejects keys that are
-        ' too short.
-        If (txtKey.Text.Length <> 12) Then
+        ' too short or hold a character that is not a hex digit.
+        If (txtKey.Text.Length <> 12) Or Not System.Text.RegularExpressions.Regex.IsMatch(txtKey.Text, "^[0-9A-Fa-f]*$") Then
             MsgBox("Error. Text need 12 digits Hex")
         Else
-            ' The key is stored only after the length check passes, and the form then closes.
+            ' The key is stored only after the check passes, and the form then closes.
             fc.RFID.MifareKey = txtKey.Text
             Me.Close()
         End If

@@ -9,11 +9,11 @@ Public Class frmUHF
             ' Empty values are not logged. Any exception while adding is swallowed, so logging
             ' never breaks a running read.
             If Value = "" Or Len(Value) = 0 Then Exit Sub
+            ' The list is emptied once it holds 1000 entries, before the newest entry is added, so
+            ' that entry stays shown.
+            If ListBox1.Items.Count >= 1000 Then ListBox1.Items.Clear()
             ListBox1.Items.Add(Value)
             ListBox1.SelectedIndex = ListBox1.Items.Count - 1
-            ' The list is emptied once it reaches 1000 entries, right after the newest entry is
-            ' selected.
-            If ListBox1.Items.Count >= 1000 Then ListBox1.Items.Clear()
         Catch ex As Exception
         End Try
     End Sub
@@ -233,6 +233,11 @@ Public Class frmUHF
         Dim Retval As MsgBoxResult
         Retval = MsgBox("Close Form ?", MsgBoxStyle.YesNo, Me.Text)
         If Retval = MsgBoxResult.Yes Then Me.Close()
+    End Sub
+
+    Private Sub frmUHF_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        ' A close from the title bar ends a running continuous read too.
+        cbConti.Checked = False
     End Sub
 
     Private Sub MenuItem1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click

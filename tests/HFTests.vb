@@ -30,6 +30,11 @@ Public Class HFTests
     End Sub
 
     <Fact>
+    Public Sub ContinuousReadEndsWhenTheDialogCloses()
+        RunHF(True, Sub(f) CloseDuringContinuousRead(f, f.cbConti, f.btReadTransponder), Iso)
+    End Sub
+
+    <Fact>
     Public Sub VersionShowsReaderInfoThenClearAndClose()
         RunHF(True, Sub(f)
                         f.btGetVersion.PerformClick()

@@ -34,7 +34,7 @@ Public Class LFTests
     End Sub
 
     <Fact>
-    Public Sub ContinuousReadRunsUntilUnchecked()
+    Public Sub ContinuousReadRunsUntilUncheckedOrClosed()
         RunLF("BT-LF btrw-rw V2", Sub(f)
                                       f.TagView.SelectedIndex = 0
                                       f.cbConti.Checked = True
@@ -42,6 +42,7 @@ Public Class LFTests
                                       f.btReadTransponder.PerformClick()
                                       Assert.StartsWith("Start Continues Read|TAG-Nr. :04A1B2C3D4|TAG-Nr. :04A1B2C3D4", Log(f.ListBox1))
                                       Assert.True(f.btReadTransponder.Enabled)
+                                      CloseDuringContinuousRead(f, f.cbConti, f.btReadTransponder)
                                   End Sub, Tag1)
     End Sub
 
@@ -62,6 +63,10 @@ Public Class LFTests
     Public Sub VersionIsLoggedThenClearAndClose()
         RunLF("BT-LF btrw-rw V2", Sub(f)
                                       Assert.Equal("Port ON", fc.lbPower.Text)
+                                      fc.CheckBox1.CheckState = CheckState.Checked
+                                      fc.CheckBox1.CheckState = CheckState.Unchecked
+                                      Assert.Equal("Powercheck = OFF", fc.lbPowerCheck.Text)
+                                      Assert.False(fc.MyBTLF.PowerCheck)
                                       f.btGetVersion.PerformClick()
                                       Assert.Equal("BT-LF btrw-rw V2", Log(f.ListBox1))
                                       f.ClearItem.PerformClick()
@@ -101,6 +106,7 @@ Public Class LFTests
                                       f.btReadTransponder.PerformClick()
                                       ChangePassword(f.TitanPassItem, "12345678")
                                       Assert.Equal("OK", Messages(3))
+                                      f.btReadTransponder.PerformClick()
                                       Assert.Equal("12345678", fc.MyBTLF.TitanPassword)
                                   End Sub, Titan)
         Assert.Contains("tag=7 00AABBCCDD 12345678", File.ReadAllText(Path.Combine(Bin, "Reader.txt")))

@@ -55,6 +55,19 @@ Public Module Program
         Opener.PerformClick()
     End Sub
 
+    ''' <summary>Starts a continuous read in a reader dialog and closes the dialog, as its title bar does, while the read runs.</summary>
+    Public Sub CloseDuringContinuousRead(ByVal Dialog As Form, ByVal Conti As CheckBox, ByVal Read As Button)
+        Dim running As Boolean
+        Conti.Checked = True
+        Expect(Function() True, Sub()
+                                     Dialog.Close()
+                                     running = Conti.Checked
+                                     Conti.Checked = False
+                                 End Sub)
+        Read.PerformClick()
+        Assert.False(running, "The continuous read went on after the dialog closed")
+    End Sub
+
     ''' <summary>The lines of a dialog's log.</summary>
     Public Function Log(ByVal List As ListBox) As String
         Return String.Join("|", List.Items.Cast(Of Object))

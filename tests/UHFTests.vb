@@ -22,6 +22,13 @@ Public Class UHFTests
     End Sub
 
     <Fact>
+    Public Sub ContinuousReadEndsWhenTheDialogCloses()
+        Reset()
+        SetReader("UHF", "ID ISC.LRU1000 UHF", True)
+        Run(Sub() Dialog(Of frmUHF)(fc.btReaderLF, Sub(f) CloseDuringContinuousRead(f, f.cbConti, f.btReadTransponder)))
+    End Sub
+
+    <Fact>
     Public Sub VersionShowsReaderInfoThenClearAndClose()
         Reset()
         SetReader("UHF", "ID ISC.LRU1000 UHF", True)
