@@ -23,7 +23,7 @@ Partial Class frmMain
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMain))
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
         Me.ExitItem = New System.Windows.Forms.MenuItem
-        Me.ReaderOtem = New System.Windows.Forms.MenuItem
+        Me.ReaderItem = New System.Windows.Forms.MenuItem
         Me.InitItem = New System.Windows.Forms.MenuItem
         Me.MenuItem2 = New System.Windows.Forms.MenuItem
         Me.SoundItem = New System.Windows.Forms.MenuItem
@@ -44,17 +44,17 @@ Partial Class frmMain
         'mainMenu1
         '
         Me.mainMenu1.MenuItems.Add(Me.ExitItem)
-        Me.mainMenu1.MenuItems.Add(Me.ReaderOtem)
+        Me.mainMenu1.MenuItems.Add(Me.ReaderItem)
         Me.mainMenu1.MenuItems.Add(Me.MenuItem2)
         '
         'ExitItem
         '
         Me.ExitItem.Text = "Exit"
         '
-        'ReaderOtem
+        'ReaderItem
         '
-        Me.ReaderOtem.MenuItems.Add(Me.InitItem)
-        Me.ReaderOtem.Text = "Reader"
+        Me.ReaderItem.MenuItems.Add(Me.InitItem)
+        Me.ReaderItem.Text = "Reader"
         '
         'InitItem
         '
@@ -190,7 +190,7 @@ Partial Class frmMain
     Friend WithEvents lbPowerCheck As System.Windows.Forms.Label
     Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
     Friend WithEvents lbPower As System.Windows.Forms.Label
-    Friend WithEvents ReaderOtem As System.Windows.Forms.MenuItem
+    Friend WithEvents ReaderItem As System.Windows.Forms.MenuItem
     Friend WithEvents lbReaderTyp As System.Windows.Forms.Label
     Friend WithEvents InitItem As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem

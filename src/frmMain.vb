@@ -744,7 +744,7 @@ Public Class frmMain
     ''' Reader traffic is logged only while the LF dialog is open and its EventItem is checked.
     ''' Otherwise it is dropped.
     ''' </summary>
-    Private Sub MyTLM30_TLMData(ByVal Sender As Object, ByVal Direction As String, ByVal Data As String) Handles MyBTLF.TLMData
+    Private Sub MyBTLF_TLMData(ByVal Sender As Object, ByVal Direction As String, ByVal Data As String) Handles MyBTLF.TLMData
         If Not (frmLFDlg Is Nothing) Then
             If frmLFDlg.EventItem.Checked = True Then
                 frmLFDlg.InfoAdd(Direction & " " & Data)
