@@ -51,7 +51,7 @@ Public Class frmHF
         cbConti.Checked = False
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OtherItem.Click
+    Private Sub OtherItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OtherItem.Click
         ListBox1.Items.Clear()
     End Sub
 
@@ -327,14 +327,14 @@ Public Class frmHF
     End Sub
 
     Private Sub MifareItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MifareItem.Click
-        Dim T As New frmMifareKey
-        T.txtKey.Text = fc.RFID.MifareKey
+        Dim myFrm As New frmMifareKey
+        myFrm.txtKey.Text = fc.RFID.MifareKey
         ' Reachable only while MifareItem is enabled, which requires index 1, so SelectedIndex is
         ' a valid index here.
-        T.lbTagInfo.Text = TagView.Items(TagView.SelectedIndex)
-        T.ShowDialog()
+        myFrm.lbTagInfo.Text = TagView.Items(TagView.SelectedIndex)
+        myFrm.ShowDialog()
         ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
-        If T IsNot Nothing Then T.Dispose() : T = Nothing
+        If myFrm IsNot Nothing Then myFrm.Dispose() : myFrm = Nothing
     End Sub
 
 #End Region

@@ -209,7 +209,7 @@ Public Class frmUHF
         End Try
     End Sub
 
-    Private Sub frmHF_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmUHF_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.cbReadWriteBox.SelectedIndex = 0
     End Sub
 
@@ -222,7 +222,7 @@ Public Class frmUHF
         ListBox1.Items.Clear()
     End Sub
 
-    Private Sub ExitItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitItem.Click
+    Private Sub ExitItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitItem.Click
         ' Unchecking ends a continuous read after its current pass, before the close prompt.
         If cbConti.Checked = True Then
             cbConti.Checked = False
@@ -240,7 +240,7 @@ Public Class frmUHF
         cbConti.Checked = False
     End Sub
 
-    Private Sub MenuItem1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         ListBox1.Items.Clear()
     End Sub
 End Class
