@@ -48,8 +48,8 @@ Public Class frmLF
     ''' Types 0 and 2 are read-only, so the block controls are disabled for them.
     ''' </summary>
     Public Sub SetActiveButton()
-        If GetTagTypeFormItem(CStr(TagView.Items(TagView.SelectedIndex))) = 0 _
-        Or GetTagTypeFormItem(CStr(TagView.Items(TagView.SelectedIndex))) = 2 Then
+        If GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex))) = 0 _
+        Or GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex))) = 2 Then
             cbReadWriteBox.Enabled = False
             NumBlock.Enabled = False
             btReadWriteData.Enabled = False
@@ -60,18 +60,18 @@ Public Class frmLF
             btReadWriteData.Enabled = True
             txtData.Enabled = True
         End If
-        If GetTagTypeFormItem(CStr(TagView.Items(TagView.SelectedIndex))) = 4 Then
+        If GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex))) = 4 Then
             ' Type 4 blocks take up to 16 characters, and all other types take 8.
             txtData.MaxLength = 16
         Else
             txtData.MaxLength = 8
         End If
 
-        If GetTagTypeFormItem(CStr(TagView.Items(TagView.SelectedIndex))) = 7 Then
+        If GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex))) = 7 Then
             SpecialItem.Enabled = True
             TitanPassItem.Enabled = True
             Hitag2Item.Enabled = False
-        ElseIf GetTagTypeFormItem(CStr(TagView.Items(TagView.SelectedIndex))) = 5 Then
+        ElseIf GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex))) = 5 Then
             SpecialItem.Enabled = True
             TitanPassItem.Enabled = False
             Hitag2Item.Enabled = True
@@ -103,7 +103,7 @@ Public Class frmLF
         Return Nothing
     End Function
 
-    Private Function GetTagTypeFormItem(ByVal value As String) As Integer
+    Private Function GetTagTypeFromItem(ByVal value As String) As Integer
         ' This uses the same "Typ N" rule, so only tag types 0 to 9 can be listed.
         Dim myRead As String = value.Substring(4, 1)
         Dim myRead2 As Integer = CInt(myRead)
@@ -119,7 +119,7 @@ Public Class frmLF
         SelectedTagIndex = TagView.SelectedIndex
         ' The type is taken from the item text, not the index, because the list contents change
         ' with the reader firmware.
-        fc.TagType = GetTagTypeFormItem(CStr(TagView.Items(TagView.SelectedIndex)))
+        fc.TagType = GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex)))
         fc.TagName = CStr(TagView.Items(TagView.SelectedIndex))
         btReadTransponder.Text = "Read Transponder (" & fc.TagType.ToString & ")"
 
@@ -138,7 +138,7 @@ Public Class frmLF
     Private Sub btReadTransponder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btReadTransponder.Click
         ' The type is read again here because ReadTransponder calls this handler directly, with
         ' Nothing as sender and e.
-        fc.TagType = GetTagTypeFormItem(CStr(TagView.Items(TagView.SelectedIndex)))
+        fc.TagType = GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex)))
         Try
             ' The buttons stay disabled while reading so that clicks handled during DoEvents
             ' cannot start a second read or a block operation. The Finally block always enables

@@ -305,11 +305,11 @@ Public Class frmRFIDData
 
     Private Function WriteDataToDataBase(ByVal TagNr As String) As Boolean
         Dim ret As Boolean = False
-        Dim NewDateSet As Boolean
+        Dim NewDataSet As Boolean
 
         'if write to database ?
         If DBStatus = "AddNew" Then
-            NewDateSet = True
+            NewDataSet = True
         End If
 
         Dim id As Object = TagNr
@@ -342,7 +342,7 @@ Public Class frmRFIDData
         Dim anzahl As Integer = fc.rs_bar.Fill(fc.ds_bar, "tblDaten")
 
         ' In Edit mode with no stored row, nothing is written and the function returns False.
-        If anzahl = 0 And NewDateSet = False Then
+        If anzahl = 0 And NewDataSet = False Then
             fc.CloseConnection()
             Exit Function
         End If
@@ -350,7 +350,7 @@ Public Class frmRFIDData
         Dim myrow As DataRow
         ' The new row is kept only for AddNew; in Edit mode it is replaced by the existing row.
         myrow = fc.ds_bar.Tables("tblDaten").NewRow
-        If NewDateSet = False Then
+        If NewDataSet = False Then
             myrow = fc.ds_bar.Tables("tblDaten").Select("VarField1='" & sTagNr & "'")(0)
         End If
 
@@ -366,7 +366,7 @@ Public Class frmRFIDData
 
         ' Only new rows are added to the table. Edited rows are already in it, so Update sends an
         ' UPDATE for them instead of an INSERT.
-        If NewDateSet = True Then
+        If NewDataSet = True Then
             fc.ds_bar.Tables("tblDaten").Rows.Add(myrow)
         End If
 
@@ -406,7 +406,7 @@ Public Class frmRFIDData
                 t = fc.MyBTLF.SelectTag(fc.TagType)
                 If fc.MyBTLF.IsTagSelect Then
                     fc.PlaySound()
-                    TextBoxAvtive(True)
+                    TextBoxActive(True)
                     txtBox1.Text = t
                     ButtonActive(2)
                     ' The tag's own data is read before the database lookup, so the lookup can
@@ -415,7 +415,7 @@ Public Class frmRFIDData
                     GetDataFromDatabase(t)
                     txtBox2.Focus()
                 Else
-                    TextBoxAvtive(False)
+                    TextBoxActive(False)
                     txtBox1.Text = "No Tag found"
                     ButtonActive(1)
                     lbInfo1.Text = "No " & lbInfo1.Text & " found"
@@ -429,14 +429,14 @@ Public Class frmRFIDData
                 If (fc.RFID.GetUID) Then
                     fc.PlaySound()
                     t = fc.RFID.UIDNr
-                    TextBoxAvtive(True)
+                    TextBoxActive(True)
                     txtBox1.Text = t
                     ButtonActive(2)
                     ReadTagDataHF()
                     GetDataFromDatabase(t)
                     txtBox2.Focus()
                 Else
-                    TextBoxAvtive(False)
+                    TextBoxActive(False)
                     txtBox1.Text = "No Tag found"
                     ButtonActive(1)
                     lbInfo1.Text = "No " & lbInfo1.Text & " found"
@@ -449,14 +449,14 @@ Public Class frmRFIDData
                 If (fc.RFID.GetUID) Then
                     fc.PlaySound()
                     t = fc.RFID.UIDNr
-                    TextBoxAvtive(True)
+                    TextBoxActive(True)
                     txtBox1.Text = t
                     ButtonActive(2)
                     ReadTagDataHF()
                     GetDataFromDatabase(t)
                     txtBox2.Focus()
                 Else
-                    TextBoxAvtive(False)
+                    TextBoxActive(False)
                     txtBox1.Text = "No Tag found"
                     ButtonActive(1)
                     lbInfo1.Text = "No " & lbInfo1.Text & " found"
@@ -480,7 +480,7 @@ Public Class frmRFIDData
     Private Sub frmRFIDData_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Everything starts disabled. Read and Data come back only if the chosen reader reports
         ' itself active.
-        TextBoxAvtive(False)
+        TextBoxActive(False)
         ButtonActive(0)
         If fc.Reader_Typ = TagReaderTyp.LF_Reader Then
             If fc.MyBTLF.Active Then
@@ -542,7 +542,7 @@ Public Class frmRFIDData
         End Select
     End Sub
 
-    Private Sub TextBoxAvtive(ByVal Active As Boolean)
+    Private Sub TextBoxActive(ByVal Active As Boolean)
         txtBox1.Enabled = Active
         txtBox2.Enabled = Active
         txtBox3.Enabled = Active
@@ -555,7 +555,7 @@ Public Class frmRFIDData
     ''' </summary>
     Private Sub btCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCancel.Click
         fc.CloseConnection()
-        TextBoxAvtive(False)
+        TextBoxActive(False)
         ButtonActive(1)
     End Sub
 
@@ -584,7 +584,7 @@ Public Class frmRFIDData
                 WriteTagDataLF()
                 WriteDataToDataBase(t)
                 ClearTextBoxes()
-                TextBoxAvtive(False)
+                TextBoxActive(False)
                 ButtonActive(1)
                 fc.PlaySound()
             End If
@@ -594,7 +594,7 @@ Public Class frmRFIDData
                 WriteTagDataHF()
                 WriteDataToDataBase(t)
                 ClearTextBoxes()
-                TextBoxAvtive(False)
+                TextBoxActive(False)
                 ButtonActive(1)
                 fc.PlaySound()
             End If
@@ -605,7 +605,7 @@ Public Class frmRFIDData
                 WriteTagDataHF()
                 WriteDataToDataBase(t)
                 ClearTextBoxes()
-                TextBoxAvtive(False)
+                TextBoxActive(False)
                 ButtonActive(1)
                 fc.PlaySound()
             End If
