@@ -105,18 +105,10 @@ Public Class frmLF
 
     Private Function GetTagTypeFromItem(ByVal value As String) As Integer
         ' This uses the same "Typ N" rule, so only tag types 0 to 9 can be listed.
-        Dim myRead As String = value.Substring(4, 1)
-        Dim myRead2 As Integer = CInt(myRead)
-        Return myRead2
+        Return CInt(value.Substring(4, 1))
     End Function
 
     Private Sub TagView_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TagView.SelectedIndexChanged
-        Dim SelectedTagIndex As Integer
-        Dim myForm As New frmPass
-        Dim TagType As String
-        TagType = ""
-
-        SelectedTagIndex = TagView.SelectedIndex
         ' The type is taken from the item text, not the index, because the list contents change
         ' with the reader firmware.
         fc.TagType = GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex)))

@@ -233,7 +233,6 @@ Public Class frmMain
     ''' </summary>
     Private Function InitDB() As Boolean
         InitDB = False
-        Dim Version As Integer = 0
         If File.Exists(InGarvetroDB) Then
             lbDBInfo.Text = "Database: " + DBName
             InitDB = True
@@ -829,7 +828,7 @@ Public Class frmMain
         cmd_select.CommandText = "SELECT COUNT(VarField1) FROM tblDaten"
         DataRead = cmd_select.ExecuteReader()
         DataRead.Read()
-        GetRecordCount = (DataRead.GetInt32(0))
+        GetRecordCount = DataRead.GetInt32(0)
 
         DataRead.Close()
         DataRead.Dispose()
@@ -853,7 +852,7 @@ Public Class frmMain
 
     End Sub
     ''' <summary>
-    ''' The result of ShowDialog is replaced by MyResult, and only a MyResult of 1 together with a
+    ''' The result of ShowDialog is not used: only a MyResult of 1 together with a
     ''' matching password passes the menu item's text to SetTagTyp. Any other outcome ends in "No
     ''' Change Reader".
     ''' </summary>
@@ -863,7 +862,7 @@ Public Class frmMain
         Dim Password As String = ""
         Try
             myPass.txtPassword.Focus()
-            i = myPass.ShowDialog()
+            myPass.ShowDialog()
             i = myPass.MyResult
 
             If (i = 1) Then
@@ -891,7 +890,7 @@ Public Class frmMain
         Dim Password As String = ""
         Try
             myPass.txtPassword.Focus()
-            i = myPass.ShowDialog()
+            myPass.ShowDialog()
             i = myPass.MyResult
 
             If (i = 1) Then
@@ -940,7 +939,7 @@ Public Class frmMain
         Dim Password As String = ""
         Try
             myPass.txtPassword.Focus()
-            i = myPass.ShowDialog()
+            myPass.ShowDialog()
             i = myPass.MyResult
 
             If (i = 1) Then

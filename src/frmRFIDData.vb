@@ -70,8 +70,6 @@ Public Class frmRFIDData
         Dim ret As Boolean
         Dim anzahl As Integer
 
-        Dim thisTime As Date
-        thisTime = Now()
         ret = False
 
 
@@ -97,8 +95,7 @@ Public Class frmRFIDData
 
             If anzahl > 0 Then
                 Dim myrow As DataRow
-                myrow = fc.ds_bar.Tables("tblDaten").NewRow
-                ' The row found by the filter replaces the new row; only the first match is used.
+                ' Only the first row that the filter finds is used.
                 myrow = fc.ds_bar.Tables("tblDaten").Select("VarField1='" & sTagNr & "'")(0)
 
                 ret = True
@@ -124,9 +121,6 @@ Public Class frmRFIDData
 
     Private Function ReadTagDataHF() As Boolean
         Dim ret As Boolean = False
-        Dim sLowData As String = ""
-        Dim sHighData As String = ""
-
         Dim tempStr As String = ""
 
         If fc.HF_Reader_Typ = HFReaderTyp.BT_HF Then
@@ -312,7 +306,6 @@ Public Class frmRFIDData
             NewDataSet = True
         End If
 
-        Dim id As Object = TagNr
         Dim thisTime As Date
         thisTime = Now()
 

@@ -230,9 +230,7 @@ Public Class frmUHF
             InfoAdd("Stop Continues Read")
         End If
 
-        Dim Retval As MsgBoxResult
-        Retval = MsgBox("Close Form ?", MsgBoxStyle.YesNo, Me.Text)
-        If Retval = MsgBoxResult.Yes Then Me.Close()
+        If MsgBox("Close Form ?", MsgBoxStyle.YesNo, Me.Text) = MsgBoxResult.Yes Then Me.Close()
     End Sub
 
     Private Sub frmUHF_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
