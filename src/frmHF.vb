@@ -179,7 +179,7 @@ Public Class frmHF
                     txtData.Text = ""
 
                     ' SRI & SLI
-                    If fc.HF_Reader_Typ = 0 Then
+                    If fc.HF_Reader_Typ = HFReaderTyp.BT_HF Then
                         If fc.RFID.ReadTagBlock(NumBlock.Value, 2, 0) Then
                             InfoAdd(fc.RFID.BlockDataAScII)
                             txtData.Text = fc.RFID.BlockDataAScII
@@ -191,7 +191,7 @@ Public Class frmHF
                     End If
 
                     ' Mifare
-                    If fc.HF_Reader_Typ = 1 Then
+                    If fc.HF_Reader_Typ = HFReaderTyp.BT_HF_MF Then
                         ' The tag is selected and the key set for the block before every Mifare
                         ' access, on both the read and the write path.
                         fc.RFID.SelectMifare()
@@ -217,7 +217,7 @@ Public Class frmHF
 
                 ' The required lengths match the MaxLength set per tag type in
                 ' TagView_SelectedIndexChanged: 8 for type 0, 16 for type 1.
-                If fc.HF_Reader_Typ = 0 And txtData.Text.Length <> 8 Then
+                If fc.HF_Reader_Typ = HFReaderTyp.BT_HF And txtData.Text.Length <> 8 Then
                     InfoAdd("Error. Text need 8 digits Hex")
                     txtData.Focus()
                     ' Exit Sub inside Try still runs the Finally block, so the buttons are enabled
@@ -225,7 +225,7 @@ Public Class frmHF
                     Exit Sub
                 End If
 
-                If fc.HF_Reader_Typ = 1 And txtData.Text.Length <> 16 Then
+                If fc.HF_Reader_Typ = HFReaderTyp.BT_HF_MF And txtData.Text.Length <> 16 Then
                     InfoAdd("Error. Text need 16 digits Hex")
                     txtData.Focus()
                     Exit Sub
@@ -237,7 +237,7 @@ Public Class frmHF
                     fc.PlaySound()
 
                     ' SRI & SLI
-                    If fc.HF_Reader_Typ = 0 Then
+                    If fc.HF_Reader_Typ = HFReaderTyp.BT_HF Then
                         If fc.RFID.WriteTagBlock(NumBlock.Value, 2, txtData.Text, 0) Then
                             InfoAdd("Write = OK")
                         Else
@@ -247,7 +247,7 @@ Public Class frmHF
                     End If
 
                     ' Mifare
-                    If fc.HF_Reader_Typ = 1 Then
+                    If fc.HF_Reader_Typ = HFReaderTyp.BT_HF_MF Then
                         fc.RFID.SelectMifare()
 
                         InfoAdd("SetKey Mifare")
@@ -318,11 +318,11 @@ Public Class frmHF
         ' left as it was and the Special menu is disabled.
         fc.HF_Reader_Typ = TagView.SelectedIndex
 
-        SpecialItem.Enabled = fc.HF_Reader_Typ = 1
-        MifareItem.Enabled = fc.HF_Reader_Typ = 1
+        SpecialItem.Enabled = fc.HF_Reader_Typ = HFReaderTyp.BT_HF_MF
+        MifareItem.Enabled = fc.HF_Reader_Typ = HFReaderTyp.BT_HF_MF
 
-        If fc.HF_Reader_Typ = 0 Then txtData.MaxLength = 8
-        If fc.HF_Reader_Typ = 1 Then txtData.MaxLength = 16
+        If fc.HF_Reader_Typ = HFReaderTyp.BT_HF Then txtData.MaxLength = 8
+        If fc.HF_Reader_Typ = HFReaderTyp.BT_HF_MF Then txtData.MaxLength = 16
 
     End Sub
 

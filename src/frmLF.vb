@@ -60,7 +60,7 @@ Public Class frmLF
             btReadWriteData.Enabled = True
             txtData.Enabled = True
         End If
-        If GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex))) = 4 Then
+        If GetTagTypeFromItem(CStr(TagView.Items(TagView.SelectedIndex))) = TagTyp.TIRIS_TAG Then
             ' Type 4 blocks take up to 16 characters, and all other types take 8.
             txtData.MaxLength = 16
         Else

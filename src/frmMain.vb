@@ -50,7 +50,7 @@ Public Class frmMain
         If Not (frmLFDlg Is Nothing) Then
             If frmLFDlg.IsKeyAction = False Then
                 If e.TriggerID.ToString() = "TRIGGER1" Or e.TriggerID.ToString = "TRIGGER3" Or e.TriggerID.ToString = "TRIGGER4" Then
-                    If Reader_Typ = 1 Then
+                    If Reader_Typ = TagReaderTyp.LF_Reader Then
                         frmLFDlg.ReadTransponder()
                     End If
                 End If
@@ -59,7 +59,7 @@ Public Class frmMain
         If Not (frmHFDlg Is Nothing) Then
             If frmHFDlg.IsKeyAction = False Then
                 If e.TriggerID.ToString() = "TRIGGER1" Or e.TriggerID.ToString = "TRIGGER3" Or e.TriggerID.ToString = "TRIGGER4" Then
-                    If Reader_Typ = 2 Then
+                    If Reader_Typ = TagReaderTyp.HF_Reader Then
                         ' KeyCount is shared by both stage handlers and all three forms. HF and
                         ' UHF read on every second counted notification. For example, a Stage1
                         ' then a Stage2 notification counts 1 and then 2, which gives one read,
@@ -76,7 +76,7 @@ Public Class frmMain
         If Not (frmUHFDlg Is Nothing) Then
             If frmUHFDlg.IsKeyAction = False Then
                 If e.TriggerID.ToString() = "TRIGGER1" Or e.TriggerID.ToString = "TRIGGER3" Or e.TriggerID.ToString = "TRIGGER4" Then
-                    If Reader_Typ = 3 Then
+                    If Reader_Typ = TagReaderTyp.UHF_Reader Then
                         KeyCount += 1
                         If KeyCount = 2 Then
                             KeyCount = 0
@@ -92,7 +92,7 @@ Public Class frmMain
         If Not (frmLFDlg Is Nothing) Then
             If frmLFDlg.IsKeyAction = False Then
                 If e.TriggerID.ToString() = "TRIGGER1" Or e.TriggerID.ToString = "TRIGGER3" Or e.TriggerID.ToString = "TRIGGER4" Then
-                    If Reader_Typ = 1 Then
+                    If Reader_Typ = TagReaderTyp.LF_Reader Then
                         KeyCount += 1
                         If KeyCount = 1 Then
                             frmLFDlg.ReadTransponder()
@@ -107,7 +107,7 @@ Public Class frmMain
         If Not (frmHFDlg Is Nothing) Then
             If frmHFDlg.IsKeyAction = False Then
                 If e.TriggerID.ToString() = "TRIGGER1" Or e.TriggerID.ToString = "TRIGGER3" Or e.TriggerID.ToString = "TRIGGER4" Then
-                    If Reader_Typ = 2 Then
+                    If Reader_Typ = TagReaderTyp.HF_Reader Then
                         KeyCount += 1
                         If KeyCount = 2 Then
                             KeyCount = 0
@@ -120,7 +120,7 @@ Public Class frmMain
         If Not (frmUHFDlg Is Nothing) Then
             If frmUHFDlg.IsKeyAction = False Then
                 If e.TriggerID.ToString() = "TRIGGER1" Or e.TriggerID.ToString = "TRIGGER3" Or e.TriggerID.ToString = "TRIGGER4" Then
-                    If Reader_Typ = 3 Then
+                    If Reader_Typ = TagReaderTyp.UHF_Reader Then
                         KeyCount += 1
                         If KeyCount = 2 Then
                             KeyCount = 0
@@ -306,7 +306,7 @@ Public Class frmMain
             Exit Sub
         End If
         KeyCount = 0
-        If Reader_Typ = 1 Then
+        If Reader_Typ = TagReaderTyp.LF_Reader Then
             frmLFDlg = New frmLF
             If MyBTLF.Active = True Then
 
@@ -327,7 +327,7 @@ Public Class frmMain
                 frmLFDlg = Nothing
             End If
         End If
-        If Reader_Typ = 2 Then
+        If Reader_Typ = TagReaderTyp.HF_Reader Then
             frmHFDlg = New frmHF
             If RFID.IsActive Then
                 RFID.CheckReaderCTS()
@@ -343,7 +343,7 @@ Public Class frmMain
                 frmHFDlg = Nothing
             End If
         End If
-        If Reader_Typ = 3 Then
+        If Reader_Typ = TagReaderTyp.UHF_Reader Then
             frmUHFDlg = New frmUHF
             If RFID.IsActive Then
                 RFID.CheckReaderCTS()
@@ -380,13 +380,13 @@ Public Class frmMain
 
         Try
             If Index = 0 Then
-                If Reader_Typ = 1 Then
+                If Reader_Typ = TagReaderTyp.LF_Reader Then
                     MyBTLF.Active = False
                 End If
-                If Reader_Typ = 2 Then
+                If Reader_Typ = TagReaderTyp.HF_Reader Then
                     RFID.ReaderUnload()
                 End If
-                If Reader_Typ = 3 Then
+                If Reader_Typ = TagReaderTyp.UHF_Reader Then
                     RFID.ReaderUnload()
                 End If
 
@@ -461,17 +461,17 @@ Public Class frmMain
     ''' </summary>
     Private Sub CheckReaderOnBoard(ByVal index As Integer)
         If index = 0 Then
-            Reader_Typ = 1 'LF-Reader
+            Reader_Typ = TagReaderTyp.LF_Reader
             CheckReaderOnBoard(1)
             If Reader_Typ = 0 Then
-                Reader_Typ = 2
+                Reader_Typ = TagReaderTyp.HF_Reader
                 CloseReader(0)
                 CheckReaderOnBoard(1)
             Else
                 Return
             End If
             If Reader_Typ = 0 Then
-                Reader_Typ = 3
+                Reader_Typ = TagReaderTyp.UHF_Reader
                 CloseReader(0)
                 CheckReaderOnBoard(1)
             Else
@@ -489,7 +489,7 @@ Public Class frmMain
             btData.Text = "Read/Write Data"
             btData.Refresh()
             IsReaderActive = False
-            If Reader_Typ = 1 Then 'LF-Reader
+            If Reader_Typ = TagReaderTyp.LF_Reader Then
                 lbReaderTyp.Text = "LF-Reader"
 
                 IsReaderActive = InitReaderLF()
@@ -523,7 +523,7 @@ Public Class frmMain
                 End If
 
             End If
-            If Reader_Typ = 2 Then 'HF
+            If Reader_Typ = TagReaderTyp.HF_Reader Then
                 lbReaderTyp.Text = "HF-Reader"
                 IsReaderActive = InitReaderHF()
                 If IsReaderActive Then
@@ -551,7 +551,7 @@ Public Class frmMain
                     Reader_Typ = 0
                 End If
             End If
-            If Reader_Typ = 3 Then 'UHF
+            If Reader_Typ = TagReaderTyp.UHF_Reader Then
                 lbReaderTyp.Text = "UHF-Reader"
                 IsReaderActive = InitReaderUHF()
                 If IsReaderActive Then
@@ -612,7 +612,7 @@ Public Class frmMain
                 btReaderLF.Refresh()
                 btData.Text = "HF Read/Write Data"
                 btData.Refresh()
-                Reader_Typ = 2
+                Reader_Typ = TagReaderTyp.HF_Reader
             Else
                 lbReaderInfo.Text = "No Reader found"
                 lbReaderInfo.Refresh()
@@ -629,7 +629,7 @@ Public Class frmMain
                 btReaderLF.Refresh()
                 btData.Text = "UHF Read/Write Data"
                 btData.Refresh()
-                Reader_Typ = 3
+                Reader_Typ = TagReaderTyp.UHF_Reader
             Else
                 lbReaderInfo.Text = "No Reader found"
                 lbReaderInfo.Refresh()
@@ -763,7 +763,7 @@ Public Class frmMain
             Exit Sub
         End If
         frmRFIDDataDlg = New frmRFIDData
-        If Reader_Typ = 1 Then
+        If Reader_Typ = TagReaderTyp.LF_Reader Then
             frmRFIDDataDlg.lbInfo1.Text = TagName
             frmRFIDDataDlg.TagInfo = TagName
             If MyBTLF.Active = True Then
@@ -771,13 +771,13 @@ Public Class frmMain
             End If
         End If
 
-        If Reader_Typ = 2 Then
+        If Reader_Typ = TagReaderTyp.HF_Reader Then
             ' HF_Reader_Typ 0 selects ISO 15693 and 1 selects ISO 14443.
-            If fc.HF_Reader_Typ = 0 Then
+            If fc.HF_Reader_Typ = HFReaderTyp.BT_HF Then
                 frmRFIDDataDlg.lbInfo1.Text = "ISO 15693 - RW"
                 frmRFIDDataDlg.TagInfo = "ISO 15693 - RW"
             End If
-            If fc.HF_Reader_Typ = 1 Then
+            If fc.HF_Reader_Typ = HFReaderTyp.BT_HF_MF Then
                 frmRFIDDataDlg.lbInfo1.Text = "ISO 14443 (Mifare) - RW"
                 frmRFIDDataDlg.TagInfo = "ISO 14443 (Mifare) - RW"
             End If
@@ -789,7 +789,7 @@ Public Class frmMain
             End If
         End If
 
-        If Reader_Typ = 3 Then
+        If Reader_Typ = TagReaderTyp.UHF_Reader Then
             frmRFIDDataDlg.lbInfo1.Text = "EPC Gen 2"
             frmRFIDDataDlg.TagInfo = "EPC Gen 2"
             If RFID.IsActive Then

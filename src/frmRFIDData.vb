@@ -102,7 +102,7 @@ Public Class frmRFIDData
 
                 ' For TagType 1 or 3, field 2 keeps the text just read from the tag; for other
                 ' types the stored database value replaces it.
-                If fc.TagType = 1 Or fc.TagType = 3 Then
+                If fc.TagType = TagTyp.Manchester_Tag Or fc.TagType = TagTyp.Temic_Tag Then
                 Else
                     txtBox2.Text = myrow("VarField2").ToString
                 End If
